@@ -81,16 +81,16 @@ Public Class Form1
         File.Delete("update.ini")
         NotifyIcon1.Visible = True
         'Load HUD font
-        HUDfont.Add(New Bitmap("HUD\spc.png"))
+        HUDfont.Add(New Bitmap("HUD/spc.png"))
         Dim i As Integer
         For i = 0 To 9
-            HUDfont.Add(New Bitmap("HUD\" & i & ".png"))
+            HUDfont.Add(New Bitmap("HUD/" & i & ".png"))
         Next
-        HUDfont.Add(New Bitmap("HUD\..png"))
-        HUDfont.Add(New Bitmap("HUD\-.png"))
-        HUDfont.Add(New Bitmap("HUD\col.png"))
+        HUDfont.Add(New Bitmap("HUD/..png"))
+        HUDfont.Add(New Bitmap("HUD/-.png"))
+        HUDfont.Add(New Bitmap("HUD/col.png"))
         For i = Asc("A") To Asc("Z")
-            HUDfont.Add(New Bitmap("HUD\" & ChrW(i) & ".png"))
+            HUDfont.Add(New Bitmap("HUD/" & ChrW(i) & ".png"))
         Next
         'Load placeable objects
         AddHandler Sound, AddressOf PlaySound
@@ -108,7 +108,7 @@ Public Class Form1
             End If
         Next
         If Directory.Exists("objects") Then
-            For Each it As String In Directory.GetFiles("objects\", "*.dll", SearchOption.AllDirectories)
+            For Each it As String In Directory.GetFiles("objects/", "*.dll", SearchOption.AllDirectories)
                 ' A DLL that fails to load or reflect shows its message, and the scan moves on to
                 ' the next file.
                 Try

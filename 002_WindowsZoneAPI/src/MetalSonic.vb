@@ -13,7 +13,7 @@ Public Class MetalSonic
         Me.X = x
         Me.Y = y
         Me.facingright = right
-        Dim infoset As Dalbelor.IniFile = Dalbelor.IniFile.FromFile("metalsonic.ini")
+        Dim infoset As Rat234.IniFile = Rat234.IniFile.FromFile("metalsonic.ini")
         Me.animationset = Animation.FromINI("metalsonic.ini")
         ' Values are parsed culture-invariant, so "0.5" reads the same on every locale. A missing
         ' key reads as 0, and a malformed value throws.

@@ -35,6 +35,13 @@ Public Module Module1
     Public bottomsolid As Boolean = True
     Public inbottomsolid As Boolean = True
     Public screenboundmode As Integer
+    ''' <summary>
+    ''' Names of screenboundmode's values: 0 wraps around, 2 stays on-screen (1 does nothing).
+    ''' </summary>
+    Public Enum ScreenWindow
+        NonConstantHScrolling = 0
+        ConstantHVScrolling = 2
+    End Enum
     Public standonscreenbottom As Boolean
     Public Enum Side
         Left
@@ -124,6 +131,17 @@ Public Module Module1
     Public maxrandtime As Integer = 100
     Public randkeys As Integer
     Public inputmode As Integer
+    Public Enum inputmodes
+        keyboard
+        controller
+        random
+        AI
+    End Enum
+    Public Enum dirmodes
+        pov
+        stick
+        buttons
+    End Enum
     Public controllerjumpbutton As Integer
     Public controllerdebugbutton As Integer
     Public controllerdebugnextbutton As Integer
@@ -140,6 +158,11 @@ Public Module Module1
     Public ReadOnly Property CurrentScreenBounds(ByVal point As Point) As Rectangle
         Get
             Return Screen.FromPoint(point).Bounds
+        End Get
+    End Property
+    Public ReadOnly Property CurrentScreenBounds(ByVal point As PointF) As Rectangle
+        Get
+            Return CurrentScreenBounds(System.Drawing.Point.Round(point))
         End Get
     End Property
     Public upkey As Keys

@@ -1,7 +1,7 @@
 Public Class MonitorBump
     Inherits Monitor
 
-    Public Sub New(ByVal x As Decimal, ByVal y As Decimal, ByVal item As PowerUpMonitor)
+    Public Sub New(ByVal x As Decimal, ByVal y As Decimal, ByVal item As MonitorBase)
         MyBase.New(x, y, item)
     End Sub
 

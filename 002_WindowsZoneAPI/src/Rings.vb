@@ -128,7 +128,7 @@ Public Class ScatteredRing
                     End If
                 End If
                 Select Case screenboundmode
-                    Case ScreenBoundMode.LevelWrap
+                    Case ScreenWindow.NonConstantHScrolling
                         If Left > screenbounds.Right Then
                             Left = UnAdjustH(AdjustH(Left) - screenbounds.Width)
                             ' lastpos moves with the ring so the gap to the current position stays
@@ -138,7 +138,7 @@ Public Class ScatteredRing
                             Right = UnAdjustH(AdjustH(Right) + screenbounds.Width)
                             lastpos.X = UnAdjustH(AdjustH(lastpos.Right) + screenbounds.Width) - lastpos.Width
                         End If
-                    Case ScreenBoundMode.Bound
+                    Case ScreenWindow.ConstantHVScrolling
                         If Right >= screenbounds.Right And xspeed > 0 Then
                             Right = screenbounds.Right
                             xspeed *= -0.25@

@@ -160,7 +160,7 @@ Public Class SpikesP
             ' spikes have left.
             If Not ground Then objectstand = Nothing
             Select Case screenboundmode
-                Case ScreenBoundMode.LevelWrap
+                Case ScreenWindow.NonConstantHScrolling
                     If Left > screenbounds.Right Then
                         Left = UnAdjustH(AdjustH(Left) - screenbounds.Width)
                         lastpos.X = UnAdjustH(AdjustH(lastpos.X) - screenbounds.Width)
@@ -168,7 +168,7 @@ Public Class SpikesP
                         Right = UnAdjustH(AdjustH(Right) + screenbounds.Width)
                         lastpos.X = UnAdjustH(AdjustH(lastpos.Right) + screenbounds.Width) - lastpos.Width
                     End If
-                Case ScreenBoundMode.Bound
+                Case ScreenWindow.ConstantHVScrolling
                     If Right >= screenbounds.Right And xspeed > 0 Then
                         Right = screenbounds.Right
                         ' Unlike rings, the spikes stop dead at a bounded edge instead of

@@ -16,26 +16,26 @@ Public MustInherit Class SpringD
         ' than Bottom or All falls through to KeepGoing.
         Select Case animnum
             Case 0
-                If Side = Module1.Side.Bottom Or Side = Module1.Side.All Then
+                If Side = Module1.Side.Bottom Or Side = Module1.Side.Middle Then
                     ChangeAnimation(1)
                     ObjectHit.Top = Bottom
-                    Return Module1.CollisionType.KeepGoing
+                    Return Module1.CollisionType.None
                 End If
             Case 1
-                If Side = Module1.Side.Bottom Or Side = Module1.Side.All Then
+                If Side = Module1.Side.Bottom Or Side = Module1.Side.Middle Then
                     ObjectHit.Top = Bottom
-                    Return Module1.CollisionType.KeepGoing
+                    Return Module1.CollisionType.None
                 End If
             Case 2
-                If Side = Module1.Side.Bottom Or Side = Module1.Side.All Then
+                If Side = Module1.Side.Bottom Or Side = Module1.Side.Middle Then
                     ObjectHit.Top = Bottom
                     ' Speed is set only in frame 2. During frames 0 and 1 the object is held under
                     ' the face but not launched.
                     ObjectHit.yspeed = Speed
-                    Return Module1.CollisionType.Pushes
+                    Return Module1.CollisionType.Solid
                 End If
         End Select
-        Return Module1.CollisionType.KeepGoing
+        Return Module1.CollisionType.None
     End Function
     Dim tick As Integer
     Public Overrides Sub Act()

@@ -16,26 +16,26 @@ Public MustInherit Class SpringL
         ' a left-face contact returns Pushes in every frame.
         Select Case animnum
             Case 0
-                If Side = Module1.Side.Left Or Side = Module1.Side.All Then
+                If Side = Module1.Side.Left Or Side = Module1.Side.Middle Then
                     ChangeAnimation(1)
                     ObjectHit.Right = Left
-                    Return Module1.CollisionType.Pushes
+                    Return Module1.CollisionType.Solid
                 End If
             Case 1
-                If Side = Module1.Side.Left Or Side = Module1.Side.All Then
+                If Side = Module1.Side.Left Or Side = Module1.Side.Middle Then
                     ObjectHit.Right = Left
-                    Return Module1.CollisionType.Pushes
+                    Return Module1.CollisionType.Solid
                 End If
             Case 2
-                If Side = Module1.Side.Left Or Side = Module1.Side.All Then
+                If Side = Module1.Side.Left Or Side = Module1.Side.Middle Then
                     ObjectHit.Right = Left
                     ' Negative Speed sends the object left, away from the face. It is applied only
                     ' in frame 2.
                     ObjectHit.xspeed = Speed
-                    Return Module1.CollisionType.Pushes
+                    Return Module1.CollisionType.Solid
                 End If
         End Select
-        Return Module1.CollisionType.KeepGoing
+        Return Module1.CollisionType.None
     End Function
     Dim tick As Integer
     Public Overrides Sub Act()

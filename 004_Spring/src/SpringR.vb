@@ -16,28 +16,28 @@ Public MustInherit Class SpringR
         ' are handled.
         Select Case animnum
             Case 0
-                If Side = Module1.Side.Right Or Side = Module1.Side.All Then
+                If Side = Module1.Side.Right Or Side = Module1.Side.Middle Then
                     ChangeAnimation(1)
                     ObjectHit.Left = Right
-                    Return Module1.CollisionType.Pushes
+                    Return Module1.CollisionType.Solid
                 End If
             Case 1
-                If Side = Module1.Side.Right Or Side = Module1.Side.All Then
+                If Side = Module1.Side.Right Or Side = Module1.Side.Middle Then
                     ' Keeping the object flush against the face stops it from passing through
                     ' before the launch.
                     ObjectHit.Left = Right
-                    Return Module1.CollisionType.Pushes
+                    Return Module1.CollisionType.Solid
                 End If
             Case 2
-                If Side = Module1.Side.Right Or Side = Module1.Side.All Then
+                If Side = Module1.Side.Right Or Side = Module1.Side.Middle Then
                     ObjectHit.Left = Right
                     ' Only frame 2 applies Speed, so the object must still touch the face during
                     ' that single cycle to be launched.
                     ObjectHit.xspeed = Speed
-                    Return Module1.CollisionType.Pushes
+                    Return Module1.CollisionType.Solid
                 End If
         End Select
-        Return Module1.CollisionType.KeepGoing
+        Return Module1.CollisionType.None
     End Function
     Dim tick As Integer
     Public Overrides Sub Act()

@@ -16,28 +16,28 @@ Public MustInherit Class SpringU
         ' KeepGoing, and only frame 2 returns Pushes.
         Select Case animnum
             Case 0
-                If Side = Module1.Side.Top Or Side = Module1.Side.All Then
+                If Side = Module1.Side.Top Or Side = Module1.Side.Middle Then
                     ChangeAnimation(1)
                     ' Setting the object's bottom on the face keeps it resting on the spring while
                     ' the spring compresses.
                     ObjectHit.Bottom = Top
-                    Return Module1.CollisionType.KeepGoing
+                    Return Module1.CollisionType.None
                 End If
             Case 1
-                If Side = Module1.Side.Top Or Side = Module1.Side.All Then
+                If Side = Module1.Side.Top Or Side = Module1.Side.Middle Then
                     ObjectHit.Bottom = Top
-                    Return Module1.CollisionType.KeepGoing
+                    Return Module1.CollisionType.None
                 End If
             Case 2
-                If Side = Module1.Side.Top Or Side = Module1.Side.All Then
+                If Side = Module1.Side.Top Or Side = Module1.Side.Middle Then
                     ObjectHit.Bottom = Top
                     ' A negative yspeed launches upward. SpringUR gives -24 and SpringUY gives
                     ' -15.
                     ObjectHit.yspeed = Speed
-                    Return Module1.CollisionType.Pushes
+                    Return Module1.CollisionType.Solid
                 End If
         End Select
-        Return Module1.CollisionType.KeepGoing
+        Return Module1.CollisionType.None
     End Function
     Dim tick As Integer
     Public Overrides Sub Act()

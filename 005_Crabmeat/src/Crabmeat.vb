@@ -23,9 +23,9 @@ Imports WindowsZoneAPI
             If playerHit.rolling Then
                 CreateObject(New ExplosionFlicky(X, Y))
                 delete = True
-                Hit = CollisionType.Touch
+                Hit = CollisionType.Rebound
             Else
-                Hit = CollisionType.Harm
+                Hit = CollisionType.Hurt
             End If
         ElseIf ObjectHit.isEnemy Then
             Hit = CollisionType.Solid
@@ -139,7 +139,7 @@ Imports WindowsZoneAPI
                     ' With no side reported, the side is inferred from the larger speed: moving
                     ' left means the crab hit the object's right side. If both speeds are zero,
                     ' the side stays NoType and nothing below applies.
-                    If collision.CollisionSide = Side.NoType Then
+                    If collision.CollisionSide = Side.Middle Then
                         If Math.Abs(xspeed) > Math.Abs(yspeed) Then
                             Select Case Math.Sign(xspeed)
                                 Case -1
@@ -256,7 +256,7 @@ Imports WindowsZoneAPI
         End Sub
         Overrides Function Hit(ByVal ObjectHit As GameObject, ByVal Side As Side) As CollisionType
             ' Any contact with a projectile hurts, including contact by a rolling player.
-            Hit = CollisionType.Harm
+            Hit = CollisionType.Hurt
         End Function
         Overrides Sub Act()
             If Not clicked Then
