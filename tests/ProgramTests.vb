@@ -134,6 +134,9 @@ Public Class ProgramTests
             Assert.False(form.objtimer.Enabled)
         Finally
             RemoveHandler create.VisibleChanged, AddressOf ClickOK
+            For i As Integer = 0 To create.CheckedListBox1.Items.Count - 1
+                create.CheckedListBox1.SetItemChecked(i, True)
+            Next
             newobjects.Clear()
         End Try
     End Sub

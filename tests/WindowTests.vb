@@ -7,11 +7,12 @@ Public Class WindowTests
     <Fact>
     Public Sub APlayerLandsOnAnXWindowAndSettingItsXMovesIt()
         Program()
-        Using xmessage As Process = Process.Start("xmessage", "-geometry 300x80+362+400 platform")
+        Dim title As String = "platform" & Process.GetCurrentProcess.Id
+        Using xmessage As Process = Process.Start("xmessage", "-title " & title & " -geometry 300x80+362+400 platform")
             Try
                 Dim wnd As SystemWindow = Nothing
                 For tries As Integer = 1 To 100
-                    wnd = Array.Find(SystemWindow.AllToplevelWindows, Function(w) w.ClassName = "Xmessage" AndAlso w.Visible)
+                    wnd = Array.Find(SystemWindow.AllToplevelWindows, Function(w) w.Title = title AndAlso w.ClassName = "Xmessage" AndAlso w.Visible)
                     If wnd IsNot Nothing Then Exit For
                     Threading.Thread.Sleep(50)
                 Next
