@@ -102,14 +102,6 @@ Public Class ProgramTests
         End Try
     End Sub
 
-    ''' <summary>
-    ''' Answers a dialog with OK once it shows, as a user would.
-    ''' </summary>
-    Private Sub ClickOK(ByVal sender As Object, ByVal e As EventArgs)
-        Dim dialog As Form = DirectCast(sender, Form)
-        If dialog.Visible Then dialog.BeginInvoke(New Action(AddressOf dialog.AcceptButton.PerformClick))
-    End Sub
-
     <Fact>
     Public Sub CreateRandomObjectsMakesTheCountOfCheckedTypesAndSetsThePeriodicTimer()
         Dim form As ProgramForm = Program()

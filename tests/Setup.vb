@@ -74,6 +74,14 @@ Friend Module Setup
     End Sub
 
     ''' <summary>
+    ''' Answers a dialog with OK once it shows, as a user would (handles VisibleChanged).
+    ''' </summary>
+    Public Sub ClickOK(ByVal sender As Object, ByVal e As EventArgs)
+        Dim dialog As Form = DirectCast(sender, Form)
+        If dialog.Visible Then dialog.BeginInvoke(New Action(AddressOf dialog.AcceptButton.PerformClick))
+    End Sub
+
+    ''' <summary>
     ''' Acts as the program's frame loop does for one object.
     ''' </summary>
     Public Sub Act(ByVal obj As GameObject, Optional ByVal times As Integer = 1)

@@ -15,7 +15,7 @@ Public Class UpdateTests
                                    context.Response.Close()
                                End Sub, Nothing)
         Dim form As New WindowsZone.Form3
-        AddHandler form.VisibleChanged, Sub() If form.Visible Then form.BeginInvoke(New Action(AddressOf form.AcceptButton.PerformClick))
+        AddHandler form.VisibleChanged, AddressOf ClickOK
         Try
             form.ShowDialog()
         Finally
