@@ -151,6 +151,8 @@ Public Class ProgramTests
         Dim form As ProgramForm = Program()
         PlayerOnGround(300).rings = 7
         form.Tick(3)
+        Threading.Thread.Sleep(1050)
+        form.Tick()
         Dim sounds As ULong = CULng(Field(form, "soundsplayed"))
         form.QuitToolStripMenuItem.PerformClick()
         Assert.True(form.IsDisposed OrElse Not form.Visible)
@@ -160,5 +162,6 @@ Public Class ProgramTests
             Assert.Contains(line, block)
         Next
         Assert.DoesNotContain("Frame count: 0", block)
+        Assert.InRange(CLng(Text.RegularExpressions.Regex.Match(block, "Max frame time: (\d+)").Groups(1).Value), 1000L, Long.MaxValue)
     End Sub
 End Class

@@ -251,7 +251,7 @@ Public Class Form1
             DirectCast(objects(0), Player).lives = 3
         End If
         Dim nowtime As DateTime = Now
-        times.Add((nowtime - time).Milliseconds)
+        times.Add((nowtime - time).TotalMilliseconds)
         maxtime = Math.Max(times(times.Count - 1), maxtime)
         mintime = Math.Min(times(times.Count - 1), mintime)
         ' Keeps only the last 10 frame times, so the FPS readout is a rolling average.

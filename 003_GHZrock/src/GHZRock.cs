@@ -78,7 +78,7 @@ namespace GHZrock
                     {
                         // A contact reported on all sides is assigned to one side by the dominant
                         // speed axis, with ties going to the vertical axis. If the speed on the
-                        // chosen axis is zero, the side stays All and no push-out happens below.
+                        // chosen axis is zero, the side stays Middle and no push-out happens below.
                         if (T.CollisionSide == Side.Middle)
                         {
                             if (Math.Abs(xspeed) > Math.Abs(yspeed))

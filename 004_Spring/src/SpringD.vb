@@ -13,7 +13,7 @@ Public MustInherit Class SpringD
     Public MustOverride ReadOnly Property Speed() As Decimal
     Public Overrides Function Hit(ObjectHit As WindowsZoneAPI.GameObject, Side As WindowsZoneAPI.Module1.Side) As Module1.CollisionType
         ' animnum 0 is at rest, 1 is compressing and 2 is launching. Contact on any side other
-        ' than Bottom or All falls through to KeepGoing.
+        ' than Bottom or Middle falls through to None.
         Select Case animnum
             Case 0
                 If Side = Module1.Side.Bottom Or Side = Module1.Side.Middle Then

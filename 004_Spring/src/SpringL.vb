@@ -13,7 +13,7 @@ Public MustInherit Class SpringL
     Public MustOverride ReadOnly Property Speed() As Decimal
     Public Overrides Function Hit(ObjectHit As WindowsZoneAPI.GameObject, Side As WindowsZoneAPI.Module1.Side) As Module1.CollisionType
         ' animnum 0 is at rest, 1 is compressing and 2 is launching. Unlike the vertical springs,
-        ' a left-face contact returns Pushes in every frame.
+        ' a left-face contact returns Solid in every frame.
         Select Case animnum
             Case 0
                 If Side = Module1.Side.Left Or Side = Module1.Side.Middle Then

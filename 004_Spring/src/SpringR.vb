@@ -12,7 +12,7 @@ Public MustInherit Class SpringR
     End Sub
     Public MustOverride ReadOnly Property Speed() As Decimal
     Public Overrides Function Hit(ObjectHit As WindowsZoneAPI.GameObject, Side As WindowsZoneAPI.Module1.Side) As Module1.CollisionType
-        ' animnum 0 is at rest, 1 is compressing and 2 is launching. Only Right or All contacts
+        ' animnum 0 is at rest, 1 is compressing and 2 is launching. Only Right or Middle contacts
         ' are handled.
         Select Case animnum
             Case 0

@@ -13,7 +13,7 @@ Public MustInherit Class SpringU
     Public MustOverride ReadOnly Property Speed() As Decimal
     Public Overrides Function Hit(ObjectHit As WindowsZoneAPI.GameObject, Side As WindowsZoneAPI.Module1.Side) As Module1.CollisionType
         ' animnum 0 is at rest, 1 is compressing and 2 is launching. Frames 0 and 1 return
-        ' KeepGoing, and only frame 2 returns Pushes.
+        ' None, and only frame 2 returns Solid.
         Select Case animnum
             Case 0
                 If Side = Module1.Side.Top Or Side = Module1.Side.Middle Then

@@ -138,7 +138,7 @@ Imports WindowsZoneAPI
                 If isSet(collision.CollisionType, CollisionType.Solid) Then
                     ' With no side reported, the side is inferred from the larger speed: moving
                     ' left means the crab hit the object's right side. If both speeds are zero,
-                    ' the side stays NoType and nothing below applies.
+                    ' the side stays Middle and nothing below applies.
                     If collision.CollisionSide = Side.Middle Then
                         If Math.Abs(xspeed) > Math.Abs(yspeed) Then
                             Select Case Math.Sign(xspeed)
