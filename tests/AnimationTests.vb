@@ -38,6 +38,33 @@ Public Class AnimationTests
         Assert.Equal(Rectangle.Empty, anims(1).Frames(0).Bounds)
     End Sub
 
+    ''' <summary>
+    ''' An object whose Call animation switches to the next animation when it ends.
+    ''' </summary>
+    Private Class Piece
+        Inherits GameObject
+        Public Overrides Sub AnimationEnded(ByVal anim As Integer)
+            ChangeAnimation(anim + 1)
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub ACallEndCanSwitchAnimationAndMirroredBoundsStayOnTheImage()
+        InProgramDir()
+        Dim file As String = WriteIni("anims=once,after" & vbLf &
+            "[once]" & vbLf & "frames=f" & vbLf & "endtype=Call" & vbLf &
+            "[after]" & vbLf & "frames=f,f" & vbLf &
+            "[f]" & vbLf & "image=a.png" & vbLf & "point=1,2" & vbLf & "bounds=0,0,6,4")
+        Dim obj As New Piece With {.animationset = Animation.FromINI(file), .X = 100, .Y = 100}
+        obj.Animate()
+        Assert.Equal({1, 0}, {obj.animnum, obj.framenum})
+        Assert.Equal(obj.ImageBounds, obj.Bounds)
+        obj.facingright = False
+        Assert.Equal(obj.ImageBounds, obj.Bounds)
+        obj.Left = 50
+        Assert.Equal(50, obj.Left)
+    End Sub
+
     <Fact>
     Public Sub FromINIThrowsOnMalformedBounds()
         InProgramDir()

@@ -50,6 +50,28 @@ Public Class ObjectTests
     End Sub
 
     <Fact>
+    Public Sub PushedObjectsThatLandedOnTheScreenBottomAreNotLiftedOntoWhatTheyArePushedInto()
+        Program()
+        PlayerOnGround(100)
+        Dim block As New SpikesU(600, screenbounds.Bottom - 16)
+        block.Bottom = screenbounds.Bottom
+        block.lastpos = block.Bounds
+        objects.Add(block)
+        Try
+            For Each pushed As GameObject In {New SpikesP(500, screenbounds.Bottom - 150), PluginTests.Make("GHZRock", 500, screenbounds.Bottom - 150)}
+                Act(pushed, 40)
+                Assert.True(pushed.ground)
+                ' The player's push moves it into the block before its own frame.
+                pushed.Right = block.Left + 1
+                Act(pushed)
+                Assert.Equal(screenbounds.Bottom, pushed.Bottom)
+            Next
+        Finally
+            objects.Remove(block)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub EveryHundredRingsGiveALife()
         Program()
         Dim p As Player = PlayerOnGround(300)

@@ -71,29 +71,32 @@ Public Class Animation
         Dim olddir As String = My.Computer.FileSystem.CurrentDirectory
         ' Relative image paths in the file resolve against the file's own folder while loading.
         My.Computer.FileSystem.CurrentDirectory = IO.Path.GetDirectoryName(IO.Path.Combine(My.Computer.FileSystem.CurrentDirectory, file))
-        Dim newcol As New Collections.ObjectModel.Collection(Of Animation)
+        Try
+            Dim newcol As New Collections.ObjectModel.Collection(Of Animation)
 
-        For Each animid In myini.GetValueOrDefault("anims", "").Split(","c)
-            Dim frames As New Collections.ObjectModel.Collection(Of Frame)
+            For Each animid In myini.GetValueOrDefault("anims", "").Split(","c)
+                Dim frames As New Collections.ObjectModel.Collection(Of Frame)
 
-            For Each frameid In myini.GetGroup(animid).GetValueOrDefault("frames", "").Split(","c)
-                Dim pointdata As String = myini.GetGroup(frameid).GetValueOrDefault("point", "0,0")
-                Dim bounds As String = myini.GetGroup(frameid).GetValueOrDefault("bounds", "0,0,0,0")
-                If myini.GetGroup(frameid).GetValueOrDefault("image", "") = "" Then
-                    ' A frame with no image gets a 1x1 bitmap but keeps its time, point and
-                    ' bounds. Bounds are left,top,right,bottom: "2,4,10,20" gives X=2, Y=4, width
-                    ' 8, height 16. A point or bounds value with too few parts, or a non-numeric
-                    ' part, throws.
-                    frames.Add(New Frame(New Bitmap(1, 1), myini.GetGroup(frameid).GetValueOrDefault("time", "1"), New Point(pointdata.Split(","c)(0), pointdata.Split(","c)(1)), Rectangle.FromLTRB(bounds.Split(","c)(0), bounds.Split(","c)(1), bounds.Split(","c)(2), bounds.Split(","c)(3))))
-                Else
-                    frames.Add(New Frame(DirectCast(Image.FromFile(myini.GetGroup(frameid).GetValueOrDefault("image", "")), Bitmap), myini.GetGroup(frameid).GetValueOrDefault("time", "1"), New Point(pointdata.Split(","c)(0), pointdata.Split(","c)(1)), Rectangle.FromLTRB(bounds.Split(","c)(0), bounds.Split(","c)(1), bounds.Split(","c)(2), bounds.Split(","c)(3))))
-                End If
+                For Each frameid In myini.GetGroup(animid).GetValueOrDefault("frames", "").Split(","c)
+                    Dim pointdata As String = myini.GetGroup(frameid).GetValueOrDefault("point", "0,0")
+                    Dim bounds As String = myini.GetGroup(frameid).GetValueOrDefault("bounds", "0,0,0,0")
+                    If myini.GetGroup(frameid).GetValueOrDefault("image", "") = "" Then
+                        ' A frame with no image gets a 1x1 bitmap but keeps its time, point and
+                        ' bounds. Bounds are left,top,right,bottom: "2,4,10,20" gives X=2, Y=4, width
+                        ' 8, height 16. A point or bounds value with too few parts, or a non-numeric
+                        ' part, throws.
+                        frames.Add(New Frame(New Bitmap(1, 1), myini.GetGroup(frameid).GetValueOrDefault("time", "1"), New Point(pointdata.Split(","c)(0), pointdata.Split(","c)(1)), Rectangle.FromLTRB(bounds.Split(","c)(0), bounds.Split(","c)(1), bounds.Split(","c)(2), bounds.Split(","c)(3))))
+                    Else
+                        frames.Add(New Frame(DirectCast(Image.FromFile(myini.GetGroup(frameid).GetValueOrDefault("image", "")), Bitmap), myini.GetGroup(frameid).GetValueOrDefault("time", "1"), New Point(pointdata.Split(","c)(0), pointdata.Split(","c)(1)), Rectangle.FromLTRB(bounds.Split(","c)(0), bounds.Split(","c)(1), bounds.Split(","c)(2), bounds.Split(","c)(3))))
+                    End If
 
+                Next
+                ' The end type must match an EndType name exactly, case included, or parsing throws.
+                newcol.Add(New Animation(frames, CType(EndType.Parse(GetType(EndType), myini.GetGroup(animid).GetValueOrDefault("endtype", "DoNothing")), EndType), myini.GetGroup(animid).GetValueOrDefault("loopstart", "0")))
             Next
-            ' The end type must match an EndType name exactly, case included, or parsing throws.
-            newcol.Add(New Animation(frames, CType(EndType.Parse(GetType(EndType), myini.GetGroup(animid).GetValueOrDefault("endtype", "DoNothing")), EndType), myini.GetGroup(animid).GetValueOrDefault("loopstart", "0")))
-        Next
-        My.Computer.FileSystem.CurrentDirectory = olddir
-        Return newcol
+            Return newcol
+        Finally
+            My.Computer.FileSystem.CurrentDirectory = olddir
+        End Try
     End Function
 End Class

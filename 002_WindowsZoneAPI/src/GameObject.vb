@@ -38,7 +38,7 @@ Public MustInherit Class GameObject
             Dim cframe As Rectangle = Me.CurrentFrame.Bounds
             Dim offset As Point = Me.CurrentFrame.Offset
             Dim drawnx As Integer = If(facingright, cframe.X, Me.ImageBounds.Width - cframe.Right)
-            Dim drawnr As New Rectangle(drawnx - offset.X + CInt(X), cframe.Y - offset.Y + CInt(Y), cframe.Width, cframe.Height)
+            Dim drawnr As New Rectangle(drawnx + If(facingright, CInt(X) - offset.X, Me.ImageBounds.X), cframe.Y - offset.Y + CInt(Y), cframe.Width, cframe.Height)
             Return drawnr
         End Get
     End Property
@@ -65,7 +65,7 @@ Public MustInherit Class GameObject
             If facingright Then
                 xpos = value - (Me.CurrentFrame.Bounds.X - Me.CurrentFrame.Offset.X)
             Else
-                xpos = value - (Me.ImageBounds.Width - Me.CurrentFrame.Bounds.Right - Me.CurrentFrame.Offset.X)
+                xpos = value - (Me.CurrentFrame.Offset.X - Me.CurrentFrame.Bounds.Right)
             End If
         End Set
     End Property
@@ -236,8 +236,8 @@ Public MustInherit Class GameObject
                         ' framecount is already 0 here, so the new animation starts cleanly.
                         animnum = Me.CurrentAnimation.loopstart
                     Case Animation.EndType.Call
-                        AnimationEnded(animnum)
                         framenum -= 1
+                        AnimationEnded(animnum)
                 End Select
             End If
         End If

@@ -37,7 +37,7 @@ Public Class MonitorBump
                     Exit For
                 Case Side.Bottom
                     Top = k.ObjectHit.Bottom
-                    yspeed = 7 / -4
+                    yspeed = 7 / 4
                 Case Side.Left
                     Right = k.ObjectHit.Left
                 Case Side.Right

@@ -146,6 +146,7 @@ Public Class Player
                 dying = False
                 If animnum = Animations.Die Then ChangeAnimation(Animations.Stand)
                 Dim attr As DebugEntryAttribute = CType(placeableobjects(debugselect).GetCustomAttributes(GetType(DebugEntryAttribute), True)(0), DebugEntryAttribute)
+                If debugimg IsNot Nothing Then debugimg.Dispose()
                 debugimg = New Bitmap(attr.image)
                 ' The image is mirrored only when the attribute asks for it and the player faces
                 ' left.
@@ -559,6 +560,7 @@ Public Class Player
                         If debugselect = 0 Then debugselect = placeableobjects.Count
                         debugselect -= 1
                         Dim attr As DebugEntryAttribute = CType(placeableobjects(debugselect).GetCustomAttributes(GetType(DebugEntryAttribute), True)(0), DebugEntryAttribute)
+                        If debugimg IsNot Nothing Then debugimg.Dispose()
                         debugimg = New Bitmap(attr.image)
                         If attr.flip And Not facingright Then debugimg.RotateFlip(RotateFlipType.RotateNoneFlipX)
                     Else
@@ -571,6 +573,7 @@ Public Class Player
                     debugselect += 1
                     If debugselect = placeableobjects.Count Then debugselect = 0
                     Dim attr As DebugEntryAttribute = CType(placeableobjects(debugselect).GetCustomAttributes(GetType(DebugEntryAttribute), True)(0), DebugEntryAttribute)
+                    If debugimg IsNot Nothing Then debugimg.Dispose()
                     debugimg = New Bitmap(attr.image)
                     If attr.flip And Not facingright Then debugimg.RotateFlip(RotateFlipType.RotateNoneFlipX)
                 End If

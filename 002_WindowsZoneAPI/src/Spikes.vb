@@ -151,6 +151,7 @@ Public Class SpikesP
                 If Bottom >= CurrentScreenBounds(Position).Bottom Then
                     Bottom = CurrentScreenBounds(Position).Bottom
                     standingnow = True
+                    yspeed = Math.Min(yspeed, 0)
                     ' The screen bottom is not an object, so nothing is carried.
                     objectstand = Nothing
                 End If

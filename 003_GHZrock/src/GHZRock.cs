@@ -145,6 +145,7 @@ namespace GHZrock
                     {
                         Bottom = Module1.get_CurrentScreenBounds(Point.Round(Position)).Bottom;
                         standing = true;
+                        yspeed = Math.Min(yspeed, 0);
                         objectstand = null;
                     }
                 }
