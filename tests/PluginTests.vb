@@ -45,4 +45,19 @@ Public Class PluginTests
         Assert.True(p.yspeed < 0, "bounces up at " & p.yspeed)
         Assert.Contains(objects, Function(o) TypeOf o Is Explosion)
     End Sub
+
+    <Fact>
+    Public Sub CrabmeatProjectilesAreRemovedOnceTheyFallBelowTheScreen()
+        Dim form As ProgramForm = Program()
+        PlayerOnGround(100)
+        Dim crab As Type = placeableobjects.Find(Function(p) p.Name = "Crabmeat")
+        Dim ball As GameObject = DirectCast(Activator.CreateInstance(crab.GetNestedType("Projectile"), {CDec(500), CDec(screenbounds.Bottom - 50), True}), GameObject)
+        objects.Add(ball)
+        Try
+            form.Tick(40)
+            Assert.DoesNotContain(ball, objects)
+        Finally
+            objects.Remove(ball)
+        End Try
+    End Sub
 End Class

@@ -271,6 +271,9 @@ Imports WindowsZoneAPI
                 If Math.Abs(xspeed) > 2 Then xspeed += DirectionMultiplier * (-0.875D)
                 X += xspeed
                 Y += yspeed
+                ' Projectiles pass through everything, so one is removed once its top passes the
+                ' bottom of the screen it is on.
+                If Top >= CurrentScreenBounds(Point.Round(Position)).Bottom Then delete = True
                 Select Case screenboundmode 'screen bounds collision
                     Case 0 'wrap
                         If Left > screenbounds.Right Then
