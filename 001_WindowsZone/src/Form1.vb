@@ -304,8 +304,9 @@ Public Class Form1
         DrawHUDStr(0, 0, strs1)
         DrawHUDStr(MeasureHUDStr(strs1).Width, 0, strs2)
         If gameover.Enabled Then
-            Dim gameoverImg As New Bitmap("GAMEOVER.png")
-            gfx.DrawImage(gameoverImg, CInt(screenbounds.Width / 2) - CInt(gameoverImg.Width / 2), CInt(screenbounds.Height / 2) - CInt(gameoverImg.Height / 2), gameoverImg.Width, gameoverImg.Height)
+            Using gameoverImg As New Bitmap("GAMEOVER.png")
+                gfx.DrawImage(gameoverImg, CInt(screenbounds.Width / 2) - CInt(gameoverImg.Width / 2), CInt(screenbounds.Height / 2) - CInt(gameoverImg.Height / 2), gameoverImg.Width, gameoverImg.Height)
+            End Using
         End If
         framecount += 1
         Invalidate()
