@@ -50,8 +50,8 @@ Public Class Form1
         log.WriteLine("Avg fps: " & framecount / (endtime - starttime).TotalSeconds)
         log.WriteLine("Max memory used: " & maxmem & " MB")
         log.WriteLine("Min memory used: " & minmem & " MB")
-        ' Objects(0) must be a Player here.
-        Dim sonic As Player = Objects(0)
+        ' objects(0) must be a Player here.
+        Dim sonic As Player = objects(0)
         log.WriteLine("Rings: " & sonic.rings)
         log.WriteLine("Rings Collected: " & sonic.totrngs)
         log.WriteLine("Lives: " & sonic.lives)
@@ -138,11 +138,11 @@ Public Class Form1
         My.Computer.FileSystem.CurrentDirectory = My.Application.Info.DirectoryPath
         snddev.SetCooperativeLevel(Handle, CooperativeLevel.Priority)
         If My.Application.CommandLineArgs.Count > 0 AndAlso My.Computer.FileSystem.FileExists(My.Application.CommandLineArgs(0)) Then
-            Objects.Add(Player.FromINI(My.Application.CommandLineArgs(0)))
+            objects.Add(Player.FromINI(My.Application.CommandLineArgs(0)))
         Else
-            Objects.Add(Player.FromINI("sonic.ini"))
+            objects.Add(Player.FromINI("sonic.ini"))
         End If
-        DirectCast(Objects(0), Player).lives = 3
+        DirectCast(objects(0), Player).lives = 3
         ' The background is never erased, because Paint always covers the whole form with the
         ' level bitmap.
         SetStyle(ControlStyles.Opaque Or ControlStyles.AllPaintingInWmPaint, True)
@@ -164,9 +164,9 @@ Public Class Form1
             End If
         Next
         ' The player starts horizontally centred, 10 px above the top of the desktop.
-        Objects(0).X = (screenbounds.Width / 2) + screenbounds.Left
-        Objects(0).Y = screenbounds.Y - 10
-        playerrestart = Point.Round(Objects(0).Position)
+        objects(0).X = (screenbounds.Width / 2) + screenbounds.Left
+        objects(0).Y = screenbounds.Y - 10
+        playerrestart = Point.Round(objects(0).Position)
         starttime = Now
         Timer1.Start()
     End Sub
@@ -234,8 +234,8 @@ Public Class Form1
             objectscreated += 1
         Next
         newobjects.Clear()
-        ' Starting at 1 means Objects(0) is never removed, even when a right-click sets its delete
-        ' flag. Code throughout casts Objects(0) to Player.
+        ' Starting at 1 means objects(0) is never removed, even when a right-click sets its delete
+        ' flag. Code throughout casts objects(0) to Player.
         i = 1
         While i < objects.Count
             If objects(i).delete Then
@@ -329,27 +329,27 @@ Public Class Form1
     Private Sub Form1_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         Select Case e.Button
             Case Windows.Forms.MouseButtons.Left
-                For Each obj As GameObject In Objects
+                For Each obj As GameObject In objects
                     If AdjustRect(obj.Bounds).Contains(e.Location) Then
                         obj.Click(UnAdjustPoint(e.Location))
                     End If
                 Next
             Case Windows.Forms.MouseButtons.Right
-                For Each obj As GameObject In Objects
+                For Each obj As GameObject In objects
                     If AdjustRect(obj.Bounds).Contains(e.Location) Then
                         obj.delete = True
                     End If
                 Next
                 ' The menu opens only over the player. The player also gets its delete flag set,
                 ' but the removal loop skips index 0.
-                If AdjustRect(Objects(0).Bounds).Contains(e.Location) Then
+                If AdjustRect(objects(0).Bounds).Contains(e.Location) Then
                     ContextMenuStrip1.Show(Me, e.Location)
                 End If
         End Select
     End Sub
 
     Private Sub Form1_MouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
-        For Each obj As GameObject In Objects
+        For Each obj As GameObject In objects
             obj.Unclick()
         Next
     End Sub
@@ -402,8 +402,8 @@ Public Class Form1
     End Sub
 
     Sub Reset() Handles ResetPositionToolStripMenuItem.Click
-        DirectCast(Objects(0), Player).lives += 1
-        DirectCast(Objects(0), Player).Reset()
+        DirectCast(objects(0), Player).lives += 1
+        DirectCast(objects(0), Player).Reset()
     End Sub
 
     Private Sub LoadPlayerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LoadPlayerToolStripMenuItem.Click
@@ -412,9 +412,9 @@ Public Class Form1
         Timer1.Stop()
         If openini.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' Lives carry over to the newly loaded player.
-            Dim lives As Integer = DirectCast(Objects(0), Player).lives
-            Objects(0) = Player.FromINI(openini.FileName)
-            DirectCast(Objects(0), Player).lives = lives
+            Dim lives As Integer = DirectCast(objects(0), Player).lives
+            objects(0) = Player.FromINI(openini.FileName)
+            DirectCast(objects(0), Player).lives = lives
             Reset()
         End If
         If enabled Then Timer1.Start()

@@ -32,7 +32,7 @@ Public Class MonitorImage
         ElseIf p = 20 Then
             RaiseEvent ReachedTop()
         ElseIf p = 40 Then
-            Delete = True
+            delete = True
         End If
     End Sub
 

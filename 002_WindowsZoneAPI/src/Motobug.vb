@@ -26,7 +26,7 @@ Public Class Motobug
             Dim p As Player = CType(ObjectHit, Player)
             If p.rolling Then
                 CreateObject(New ExplosionFlicky(X, Y))
-                Delete = True
+                delete = True
                 Return CollisionType.Rebound
             Else
                 Return CollisionType.Hurt
@@ -131,7 +131,7 @@ Public Class Motobug
             ' Without standonscreenbottom it falls through and is deleted once fully below the
             ' screen; with it, the screen bottom acts as floor with no platform.
             If Not standonscreenbottom Then
-                If Top >= CurrentScreenBounds(Point.Round(Position)).Bottom Then Delete = True
+                If Top >= CurrentScreenBounds(Point.Round(Position)).Bottom Then delete = True
             Else
                 If Bottom >= CurrentScreenBounds(Point.Round(Position)).Bottom Then
                     Bottom = CurrentScreenBounds(Point.Round(Position)).Bottom

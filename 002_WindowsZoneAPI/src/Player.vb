@@ -139,7 +139,7 @@ Public Class Player
     ''' </summary>
     Public Overrides Sub Act()
         UpdateControllerData()
-        If mycontroller.Buttonspressed.Debug Then
+        If mycontroller.ButtonsPressed.Debug Then
             debug = Not debug
             If debug Then
                 ground = False
@@ -159,10 +159,10 @@ Public Class Player
             If Not debug Then
                 Dim justjumped As Boolean = False
                 If ground And Not dying Then
-                    If mycontroller.Buttonspressed.Jump Then
+                    If mycontroller.ButtonsPressed.Jump Then
                         ' Jump with Down held while slow (|xspeed| <= 1) charges a spindash
                         ' instead of jumping; each press adds 2 to the charge, up to 8.
-                        If (Not mycontroller.Buttonsheld.Down) Or Math.Abs(xspeed) > 1 Then
+                        If (Not mycontroller.ButtonsHeld.Down) Or Math.Abs(xspeed) > 1 Then
                             'Jump
                             yspeed = -jumpspeed
                             ' ground is cleared here, so the check below falls to the air branch
@@ -204,7 +204,7 @@ Public Class Player
                         End If
                     Else
                         If Not rolling Then
-                            If mycontroller.Buttonsheld.Up And xspeed = 0 Then
+                            If mycontroller.ButtonsHeld.Up And xspeed = 0 Then
                                 ChangeAnimation(Animations.Lookup)
                             ElseIf animnum = Animations.Lookup Then
                                 ChangeAnimation(Animations.Stand)
@@ -393,7 +393,7 @@ Public Class Player
                                     Top = info.ObjectHit.Bottom
                                     yspeed = Math.Max(yspeed, 0)
                                 Case Side.Left 'Hit left side
-                                    If info.ObjectHit.pushable Then
+                                    If info.ObjectHit.Pushable Then
                                         If xspeed > 0 Then 'Moving fast enough to push things
                                             ' Pushing moves the object 1 pixel per frame, and only
                                             ' while grounded and not at the screen edge. A
@@ -410,7 +410,7 @@ Public Class Player
                                     Right = info.ObjectHit.Left
                                     xspeed = Math.Min(xspeed, 0)
                                 Case Side.Right 'Hit right side
-                                    If info.ObjectHit.pushable Then
+                                    If info.ObjectHit.Pushable Then
                                         If xspeed < 0 Then
                                             If info.ObjectHit.Left > screenbounds.Left And ground Then info.ObjectHit.X -= 1
                                         ElseIf spindashing And (Not facingright) Then
@@ -552,11 +552,11 @@ Public Class Player
                     End If
                 End If
             Else 'debug-mode
-                If mycontroller.Buttonspressed.Jump Then
+                If mycontroller.ButtonsPressed.Jump Then
                     ' With Debugnext held, Jump steps the selection back and wraps from 0 to the
                     ' last entry. On a frame where Debugnext is also newly pressed, the step
                     ' forward below cancels it out.
-                    If mycontroller.Buttonsheld.Debugnext Then
+                    If mycontroller.ButtonsHeld.Debugnext Then
                         If debugselect = 0 Then debugselect = placeableobjects.Count
                         debugselect -= 1
                         Dim attr As DebugEntryAttribute = CType(placeableobjects(debugselect).GetCustomAttributes(GetType(DebugEntryAttribute), True)(0), DebugEntryAttribute)
@@ -569,7 +569,7 @@ Public Class Player
                         CreateObject(CType(Activator.CreateInstance(placeableobjects(debugselect), {X, Y, facingright}), GameObject))
                     End If
                 End If
-                If mycontroller.Buttonspressed.Debugnext Then
+                If mycontroller.ButtonsPressed.Debugnext Then
                     debugselect += 1
                     If debugselect = placeableobjects.Count Then debugselect = 0
                     Dim attr As DebugEntryAttribute = CType(placeableobjects(debugselect).GetCustomAttributes(GetType(DebugEntryAttribute), True)(0), DebugEntryAttribute)
@@ -577,16 +577,16 @@ Public Class Player
                     debugimg = New Bitmap(attr.image)
                     If attr.flip And Not facingright Then debugimg.RotateFlip(RotateFlipType.RotateNoneFlipX)
                 End If
-                If mycontroller.Buttonsheld.Left Then
+                If mycontroller.ButtonsHeld.Left Then
                     X -= 4
                 End If
-                If mycontroller.Buttonsheld.Right Then
+                If mycontroller.ButtonsHeld.Right Then
                     X += 4
                 End If
-                If mycontroller.Buttonsheld.Up Then
+                If mycontroller.ButtonsHeld.Up Then
                     Y -= 4
                 End If
-                If mycontroller.Buttonsheld.Down Then
+                If mycontroller.ButtonsHeld.Down Then
                     Y += 4
                 End If
             End If
@@ -726,51 +726,51 @@ Public Class Player
     Public Overridable Sub UpdateControllerData()
         ' Pressed is cleared every frame and set only when held goes from False to True, so it
         ' lasts one frame per press.
-        mycontroller.Buttonspressed.Clear()
+        mycontroller.ButtonsPressed.Clear()
         Select Case inputmode
             Case inputmodes.keyboard
                 If MyComputer.isKeyPressed(upkey) Then
-                    If mycontroller.Buttonsheld.Up = False Then mycontroller.Buttonspressed.Up = True
-                    mycontroller.Buttonsheld.Up = True
+                    If mycontroller.ButtonsHeld.Up = False Then mycontroller.ButtonsPressed.Up = True
+                    mycontroller.ButtonsHeld.Up = True
                 Else
-                    mycontroller.Buttonsheld.Up = False
+                    mycontroller.ButtonsHeld.Up = False
                 End If
                 If MyComputer.isKeyPressed(downkey) Then
-                    If mycontroller.Buttonsheld.Down = False Then mycontroller.Buttonspressed.Down = True
-                    mycontroller.Buttonsheld.Down = True
+                    If mycontroller.ButtonsHeld.Down = False Then mycontroller.ButtonsPressed.Down = True
+                    mycontroller.ButtonsHeld.Down = True
                 Else
-                    mycontroller.Buttonsheld.Down = False
+                    mycontroller.ButtonsHeld.Down = False
                 End If
                 If MyComputer.isKeyPressed(leftkey) Then
-                    If mycontroller.Buttonsheld.Left = False Then mycontroller.Buttonspressed.Left = True
-                    mycontroller.Buttonsheld.Left = True
+                    If mycontroller.ButtonsHeld.Left = False Then mycontroller.ButtonsPressed.Left = True
+                    mycontroller.ButtonsHeld.Left = True
                 Else
-                    mycontroller.Buttonsheld.Left = False
+                    mycontroller.ButtonsHeld.Left = False
                 End If
                 If MyComputer.isKeyPressed(rightkey) Then
-                    If mycontroller.Buttonsheld.Right = False Then mycontroller.Buttonspressed.Right = True
-                    mycontroller.Buttonsheld.Right = True
+                    If mycontroller.ButtonsHeld.Right = False Then mycontroller.ButtonsPressed.Right = True
+                    mycontroller.ButtonsHeld.Right = True
                 Else
-                    mycontroller.Buttonsheld.Right = False
+                    mycontroller.ButtonsHeld.Right = False
                 End If
                 If MyComputer.isKeyPressed(jumpkey) Then
-                    If mycontroller.Buttonsheld.Jump = False Then mycontroller.Buttonspressed.Jump = True
-                    mycontroller.Buttonsheld.Jump = True
+                    If mycontroller.ButtonsHeld.Jump = False Then mycontroller.ButtonsPressed.Jump = True
+                    mycontroller.ButtonsHeld.Jump = True
                 Else
-                    mycontroller.Buttonsheld.Jump = False
+                    mycontroller.ButtonsHeld.Jump = False
                 End If
                 If MyComputer.isKeyPressed(debugkey) Then
-                    If mycontroller.Buttonsheld.Debug = False Then mycontroller.Buttonspressed.Debug = True
-                    mycontroller.Buttonsheld.Debug = True
+                    If mycontroller.ButtonsHeld.Debug = False Then mycontroller.ButtonsPressed.Debug = True
+                    mycontroller.ButtonsHeld.Debug = True
                 Else
-                    mycontroller.Buttonsheld.Debug = False
+                    mycontroller.ButtonsHeld.Debug = False
                 End If
 
                 If MyComputer.isKeyPressed(debugnextkey) Then
-                    If mycontroller.Buttonsheld.Debugnext = False Then mycontroller.Buttonspressed.Debugnext = True
-                    mycontroller.Buttonsheld.Debugnext = True
+                    If mycontroller.ButtonsHeld.Debugnext = False Then mycontroller.ButtonsPressed.Debugnext = True
+                    mycontroller.ButtonsHeld.Debugnext = True
                 Else
-                    mycontroller.Buttonsheld.Debugnext = False
+                    mycontroller.ButtonsHeld.Debugnext = False
                 End If
 
             Case inputmodes.controller
@@ -797,118 +797,118 @@ Public Class Player
                     Case dirmodes.pov
                         'PointOfView Changes
                         If mystate.GetPointOfView(0) >= (315 * 100) Or ((mystate.GetPointOfView(0) <= (45 * 100)) And (mystate.GetPointOfView(0) >= 0)) Then
-                            If mycontroller.Buttonsheld.Up = False Then mycontroller.Buttonspressed.Up = True
-                            mycontroller.Buttonsheld.Up = True
+                            If mycontroller.ButtonsHeld.Up = False Then mycontroller.ButtonsPressed.Up = True
+                            mycontroller.ButtonsHeld.Up = True
                         Else
-                            mycontroller.Buttonsheld.Up = False
+                            mycontroller.ButtonsHeld.Up = False
                         End If
                         If mystate.GetPointOfView(0) >= (135 * 100) And mystate.GetPointOfView(0) <= (225 * 100) Then
-                            If mycontroller.Buttonsheld.Down = False Then mycontroller.Buttonspressed.Down = True
-                            mycontroller.Buttonsheld.Down = True
+                            If mycontroller.ButtonsHeld.Down = False Then mycontroller.ButtonsPressed.Down = True
+                            mycontroller.ButtonsHeld.Down = True
                         Else
-                            mycontroller.Buttonsheld.Down = False
+                            mycontroller.ButtonsHeld.Down = False
                         End If
                         If mystate.GetPointOfView(0) >= (225 * 100) And mystate.GetPointOfView(0) <= (315 * 100) Then
-                            If mycontroller.Buttonsheld.Left = False Then mycontroller.Buttonspressed.Left = True
-                            mycontroller.Buttonsheld.Left = True
+                            If mycontroller.ButtonsHeld.Left = False Then mycontroller.ButtonsPressed.Left = True
+                            mycontroller.ButtonsHeld.Left = True
                         Else
-                            mycontroller.Buttonsheld.Left = False
+                            mycontroller.ButtonsHeld.Left = False
                         End If
                         If mystate.GetPointOfView(0) >= (45 * 100) And mystate.GetPointOfView(0) <= (135 * 100) Then
-                            If mycontroller.Buttonsheld.Right = False Then mycontroller.Buttonspressed.Right = True
-                            mycontroller.Buttonsheld.Right = True
+                            If mycontroller.ButtonsHeld.Right = False Then mycontroller.ButtonsPressed.Right = True
+                            mycontroller.ButtonsHeld.Right = True
                         Else
-                            mycontroller.Buttonsheld.Right = False
+                            mycontroller.ButtonsHeld.Right = False
                         End If
                     Case dirmodes.stick
                         ' With the default axis range of 0 to 65535, the middle half of each axis
                         ' is a dead zone.
                         If mystate.Y < 16384 Then
                             'stick pointing up
-                            If mycontroller.Buttonsheld.Up = False Then mycontroller.Buttonspressed.Up = True
-                            mycontroller.Buttonsheld.Up = True
+                            If mycontroller.ButtonsHeld.Up = False Then mycontroller.ButtonsPressed.Up = True
+                            mycontroller.ButtonsHeld.Up = True
                         Else
-                            mycontroller.Buttonsheld.Up = False
+                            mycontroller.ButtonsHeld.Up = False
                         End If
                         If mystate.Y > 49152 Then
                             'stick pointing down
-                            If mycontroller.Buttonsheld.Down = False Then mycontroller.Buttonspressed.Down = True
-                            mycontroller.Buttonsheld.Down = True
+                            If mycontroller.ButtonsHeld.Down = False Then mycontroller.ButtonsPressed.Down = True
+                            mycontroller.ButtonsHeld.Down = True
                         Else
-                            mycontroller.Buttonsheld.Down = False
+                            mycontroller.ButtonsHeld.Down = False
                         End If
                         If mystate.X < 16384 Then
                             'stick pointing left
-                            If mycontroller.Buttonsheld.Left = False Then mycontroller.Buttonspressed.Left = True
-                            mycontroller.Buttonsheld.Left = True
+                            If mycontroller.ButtonsHeld.Left = False Then mycontroller.ButtonsPressed.Left = True
+                            mycontroller.ButtonsHeld.Left = True
                         Else
-                            mycontroller.Buttonsheld.Left = False
+                            mycontroller.ButtonsHeld.Left = False
                         End If
                         If mystate.X > 49152 Then
                             'stick pointing right
-                            If mycontroller.Buttonsheld.Right = False Then mycontroller.Buttonspressed.Right = True
-                            mycontroller.Buttonsheld.Right = True
+                            If mycontroller.ButtonsHeld.Right = False Then mycontroller.ButtonsPressed.Right = True
+                            mycontroller.ButtonsHeld.Right = True
                         Else
-                            mycontroller.Buttonsheld.Right = False
+                            mycontroller.ButtonsHeld.Right = False
                         End If
                     Case dirmodes.buttons
                         'Buttons
                         If isSet(mystate.GetButtons(controllerupbutton), &H80) Then
                             'up button pressed
-                            If mycontroller.Buttonsheld.Up = False Then mycontroller.Buttonspressed.Up = True
-                            mycontroller.Buttonsheld.Up = True
+                            If mycontroller.ButtonsHeld.Up = False Then mycontroller.ButtonsPressed.Up = True
+                            mycontroller.ButtonsHeld.Up = True
                         Else
-                            mycontroller.Buttonsheld.Up = False
+                            mycontroller.ButtonsHeld.Up = False
                         End If
                         If isSet(mystate.GetButtons(controllerdownbutton), &H80) Then
                             'down button pressed
-                            If mycontroller.Buttonsheld.Down = False Then mycontroller.Buttonspressed.Down = True
-                            mycontroller.Buttonsheld.Down = True
+                            If mycontroller.ButtonsHeld.Down = False Then mycontroller.ButtonsPressed.Down = True
+                            mycontroller.ButtonsHeld.Down = True
                         Else
-                            mycontroller.Buttonsheld.Down = False
+                            mycontroller.ButtonsHeld.Down = False
                         End If
                         If isSet(mystate.GetButtons(controllerleftbutton), &H80) Then
                             'left button pressed
-                            If mycontroller.Buttonsheld.Left = False Then mycontroller.Buttonspressed.Left = True
-                            mycontroller.Buttonsheld.Left = True
+                            If mycontroller.ButtonsHeld.Left = False Then mycontroller.ButtonsPressed.Left = True
+                            mycontroller.ButtonsHeld.Left = True
                         Else
-                            mycontroller.Buttonsheld.Left = False
+                            mycontroller.ButtonsHeld.Left = False
                         End If
                         If isSet(mystate.GetButtons(controllerrightbutton), &H80) Then
                             'right button pressed
-                            If mycontroller.Buttonsheld.Right = False Then mycontroller.Buttonspressed.Right = True
-                            mycontroller.Buttonsheld.Right = True
+                            If mycontroller.ButtonsHeld.Right = False Then mycontroller.ButtonsPressed.Right = True
+                            mycontroller.ButtonsHeld.Right = True
                         Else
-                            mycontroller.Buttonsheld.Right = False
+                            mycontroller.ButtonsHeld.Right = False
                         End If
                 End Select
                 If isSet(mystate.GetButtons(controllerjumpbutton), &H80) Then
                     'jump button presses
-                    If mycontroller.Buttonsheld.Jump = False Then mycontroller.Buttonspressed.Jump = True
-                    mycontroller.Buttonsheld.Jump = True
+                    If mycontroller.ButtonsHeld.Jump = False Then mycontroller.ButtonsPressed.Jump = True
+                    mycontroller.ButtonsHeld.Jump = True
                 Else
-                    mycontroller.Buttonsheld.Jump = False
+                    mycontroller.ButtonsHeld.Jump = False
                 End If
 
                 If isSet(mystate.GetButtons(controllerdebugbutton), &H80) Then
-                    If mycontroller.Buttonsheld.Debug = False Then mycontroller.Buttonspressed.Debug = True
-                    mycontroller.Buttonsheld.Debug = True
+                    If mycontroller.ButtonsHeld.Debug = False Then mycontroller.ButtonsPressed.Debug = True
+                    mycontroller.ButtonsHeld.Debug = True
                 Else
-                    mycontroller.Buttonsheld.Debug = False
+                    mycontroller.ButtonsHeld.Debug = False
                 End If
 
                 If isSet(mystate.GetButtons(controllerdebugnextbutton), &H80) Then
-                    If mycontroller.Buttonsheld.Debugnext = False Then mycontroller.Buttonspressed.Debugnext = True
-                    mycontroller.Buttonsheld.Debugnext = True
+                    If mycontroller.ButtonsHeld.Debugnext = False Then mycontroller.ButtonsPressed.Debugnext = True
+                    mycontroller.ButtonsHeld.Debugnext = True
                 Else
-                    mycontroller.Buttonsheld.Debugnext = False
+                    mycontroller.ButtonsHeld.Debugnext = False
                 End If
 
             Case inputmodes.random
                 randomtime -= 1
                 If randomtime = 0 Then
                     'randomize
-                    mycontroller.Buttonsheld.Clear()
+                    mycontroller.ButtonsHeld.Clear()
                     ' randomtime counts frames until the next draw, from 1 to maxrandtime.
                     randomtime = randomgen.Next(1, maxrandtime + 1)
                     For i As Integer = 0 To randkeys - 1
@@ -916,29 +916,29 @@ Public Class Player
                         ' same key, so fewer than randkeys keys may be held.
                         Select Case randomgen.Next(0, 6)
                             Case 1
-                                mycontroller.Buttonsheld.Up = True
+                                mycontroller.ButtonsHeld.Up = True
                             Case 2
-                                mycontroller.Buttonsheld.Down = True
+                                mycontroller.ButtonsHeld.Down = True
                             Case 3
-                                mycontroller.Buttonsheld.Left = True
+                                mycontroller.ButtonsHeld.Left = True
                             Case 4
-                                mycontroller.Buttonsheld.Right = True
+                                mycontroller.ButtonsHeld.Right = True
                             Case 5
-                                mycontroller.Buttonsheld.Jump = True
+                                mycontroller.ButtonsHeld.Jump = True
                             Case 6
-                                mycontroller.Buttonsheld.Debug = True
+                                mycontroller.ButtonsHeld.Debug = True
                             Case 7
-                                mycontroller.Buttonsheld.Debugnext = True
+                                mycontroller.ButtonsHeld.Debugnext = True
                         End Select
                     Next
                     ' Each new set counts as fresh presses only on the frame it is drawn.
-                    mycontroller.Buttonspressed.Up = mycontroller.Buttonsheld.Up
-                    mycontroller.Buttonspressed.Down = mycontroller.Buttonsheld.Down
-                    mycontroller.Buttonspressed.Left = mycontroller.Buttonsheld.Left
-                    mycontroller.Buttonspressed.Right = mycontroller.Buttonsheld.Right
-                    mycontroller.Buttonspressed.Jump = mycontroller.Buttonsheld.Jump
-                    mycontroller.Buttonspressed.Debug = mycontroller.Buttonsheld.Debug
-                    mycontroller.Buttonspressed.Debugnext = mycontroller.Buttonsheld.Debugnext
+                    mycontroller.ButtonsPressed.Up = mycontroller.ButtonsHeld.Up
+                    mycontroller.ButtonsPressed.Down = mycontroller.ButtonsHeld.Down
+                    mycontroller.ButtonsPressed.Left = mycontroller.ButtonsHeld.Left
+                    mycontroller.ButtonsPressed.Right = mycontroller.ButtonsHeld.Right
+                    mycontroller.ButtonsPressed.Jump = mycontroller.ButtonsHeld.Jump
+                    mycontroller.ButtonsPressed.Debug = mycontroller.ButtonsHeld.Debug
+                    mycontroller.ButtonsPressed.Debugnext = mycontroller.ButtonsHeld.Debugnext
                 End If
             Case inputmodes.AI
                 Dim nearesthurter As PointF = Nothing
@@ -958,17 +958,17 @@ Public Class Player
                 ' The AI only steers sideways away from the nearest threat and never jumps. With
                 ' nothing near it stops, and at an equal X the held keys are left as they are.
                 If nearesthurter = Nothing Then 'Run away from closest object
-                    mycontroller.Buttonsheld.Left = False
-                    mycontroller.Buttonsheld.Right = False
+                    mycontroller.ButtonsHeld.Left = False
+                    mycontroller.ButtonsHeld.Right = False
                 ElseIf nearesthurter.X < X Then
                     'Run away to right
-                    If mycontroller.Buttonsheld.Right = False Then mycontroller.Buttonspressed.Right = True
-                    mycontroller.Buttonsheld.Right = True
-                    mycontroller.Buttonsheld.Left = False
+                    If mycontroller.ButtonsHeld.Right = False Then mycontroller.ButtonsPressed.Right = True
+                    mycontroller.ButtonsHeld.Right = True
+                    mycontroller.ButtonsHeld.Left = False
                 ElseIf nearesthurter.X > X Then
-                    If mycontroller.Buttonsheld.Left = False Then mycontroller.Buttonspressed.Left = True
-                    mycontroller.Buttonsheld.Left = True
-                    mycontroller.Buttonsheld.Right = False
+                    If mycontroller.ButtonsHeld.Left = False Then mycontroller.ButtonsPressed.Left = True
+                    mycontroller.ButtonsHeld.Left = True
+                    mycontroller.ButtonsHeld.Right = False
                 End If
         End Select
     End Sub
