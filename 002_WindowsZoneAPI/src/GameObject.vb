@@ -38,8 +38,7 @@ Public MustInherit Class GameObject
             Dim cframe As Rectangle = Me.CurrentFrame.Bounds
             Dim offset As Point = Me.CurrentFrame.Offset
             Dim drawnx As Integer = If(facingright, cframe.X, Me.ImageBounds.Width - cframe.Right)
-            Dim drawnr As New Rectangle(drawnx + If(facingright, CInt(X) - offset.X, Me.ImageBounds.X), cframe.Y - offset.Y + CInt(Y), cframe.Width, cframe.Height)
-            Return drawnr
+            Return New Rectangle(drawnx + If(facingright, CInt(X) - offset.X, Me.ImageBounds.X), cframe.Y - offset.Y + CInt(Y), cframe.Width, cframe.Height)
         End Get
     End Property
     Public Property Bottom As Integer
@@ -98,8 +97,7 @@ Public MustInherit Class GameObject
     Public Overridable Property Position() As PointF
         Get
             ' Decimal is narrowed to Single here, so precision can be lost.
-            Dim pos As New PointF(xpos, ypos)
-            Return pos
+            Return New PointF(xpos, ypos)
         End Get
         Set(ByVal value As PointF)
             xpos = value.X
@@ -127,8 +125,7 @@ Public MustInherit Class GameObject
             ' Facing left, the offset is measured from the right edge of the mirrored image. With
             ' width 32 and offset X 10 at X=100, the image starts at 90 facing right and 78 facing
             ' left.
-            Dim rect As System.Drawing.Rectangle = New Rectangle(X - If(facingright, CurrentFrame.Offset.X, CurrentFrame(facingright).Width - CurrentFrame.Offset.X), Y - CurrentFrame.Offset.Y, CurrentFrame(facingright).Width, CurrentFrame(facingright).Height)
-            Return rect
+            Return New Rectangle(X - If(facingright, CurrentFrame.Offset.X, CurrentFrame(facingright).Width - CurrentFrame.Offset.X), Y - CurrentFrame.Offset.Y, CurrentFrame(facingright).Width, CurrentFrame(facingright).Height)
         End Get
     End Property
     Public ReadOnly Property CurrentImage() As Bitmap

@@ -124,7 +124,7 @@ Public Class MegaMoto
             ' A Middle overlap is resolved along the faster axis, and ties go vertical. With both
             ' speeds zero it stays Middle and nothing is pushed out.
             For Each info In Me.CheckCollision()
-                If isSet(CType(info.CollisionType, UInt32), CollisionType.Solid) Then
+                If isSet(info.CollisionType, CollisionType.Solid) Then
                     If info.CollisionSide = Side.Middle Then
                         If Math.Abs(Me.xspeed) > Math.Abs(Me.yspeed) Then
                             Select Case Math.Sign(Me.xspeed)

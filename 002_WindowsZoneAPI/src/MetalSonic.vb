@@ -105,7 +105,7 @@ Public Class MetalSonic
     Public Overrides Sub Reset()
         GiveLives(-1)
         If Me.lives > 0 Then
-            Me.Position = CType(Module1.playerrestart, PointF)
+            Me.Position = Module1.playerrestart
             Me.xspeed = 0
             Me.yspeed = 0
             Me.rolling = False

@@ -1,4 +1,3 @@
-Imports System.Math
 Imports System.Windows.Forms
 Imports System.Drawing
 

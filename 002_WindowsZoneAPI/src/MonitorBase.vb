@@ -127,7 +127,7 @@ Public MustInherit Class MonitorBase
                 ' Middle overlaps resolve along the faster axis, and ties go vertical. With both
                 ' speeds zero the overlap is left unresolved.
                 For Each info In Me.CheckCollision()
-                    If isSet(CType(info.CollisionType, UInt32), CollisionType.Solid) Then
+                    If isSet(info.CollisionType, CollisionType.Solid) Then
                         If info.CollisionSide = Side.Middle Then
                             If Math.Abs(Me.xspeed) > Math.Abs(Me.yspeed) Then
                                 Select Case Math.Sign(Me.xspeed)

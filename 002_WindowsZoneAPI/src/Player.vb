@@ -111,7 +111,6 @@ Public Class Player
         spindashing = False
         dying = False
         jumping = False
-        dying = False
     End Sub
 
     Public Overrides Function Hit(ByVal ObjectHit As GameObject, ByVal Side As Module1.Side) As Module1.CollisionType
@@ -442,7 +441,6 @@ Public Class Player
                                     spindashing = False
                                     dying = False
                                     jumping = False
-                                    dying = False
 
                                     ' A shield absorbs the hit: it is lost and the rings are kept.
                                     If Not shielded Then

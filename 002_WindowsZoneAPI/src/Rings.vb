@@ -1,4 +1,4 @@
-Imports System.Drawing, System.Runtime.InteropServices, Microsoft.DirectX.DirectInput
+Imports System.Drawing
 ''' <summary>
 ''' Ring.ini holds the Spin and Collect animations selected by the Animations values below.
 ''' </summary>

@@ -1,5 +1,4 @@
 using System;
-using System.Linq;
 using WindowsZoneAPI;
 using System.Drawing;
 using static WindowsZoneAPI.Module1;
@@ -17,7 +16,6 @@ namespace GHZrock
             }
         }
         public GHZRock(decimal X, decimal Y, bool right)
-            : base()
         {
             this.X = X;
             this.Y = Y;
@@ -68,28 +66,27 @@ namespace GHZrock
                     // Uses the previous frame's ground flag. This carries the rock by the
                     // platform's horizontal movement since its last position and keeps it on the
                     // platform's top.
-                    X += (decimal)(objectstand.Left - objectstand.lastpos.Left);
+                    X += objectstand.Left - objectstand.lastpos.Left;
                     Bottom = objectstand.Top;
                 }
                 foreach (Module1.CollisionInfo info in CheckCollision())
                 {
-                    Module1.CollisionInfo T = info;
-                    if (Module1.isSet((uint)T.CollisionType, (uint)CollisionType.Solid))
+                    if (Module1.isSet((uint)info.CollisionType, (uint)CollisionType.Solid))
                     {
                         // A contact reported on all sides is assigned to one side by the dominant
                         // speed axis, with ties going to the vertical axis. If the speed on the
                         // chosen axis is zero, the side stays Middle and no push-out happens below.
-                        if (T.CollisionSide == Side.Middle)
+                        if (info.CollisionSide == Side.Middle)
                         {
                             if (Math.Abs(xspeed) > Math.Abs(yspeed))
                             {
                                 switch (Math.Sign(xspeed))
                                 {
                                     case -1:
-                                        T.CollisionSide = Side.Right;
+                                        info.CollisionSide = Side.Right;
                                         break;
                                     case 1:
-                                        T.CollisionSide = Side.Left;
+                                        info.CollisionSide = Side.Left;
                                         break;
                                 }
                             }
@@ -98,34 +95,34 @@ namespace GHZrock
                                 switch (Math.Sign(yspeed))
                                 {
                                     case -1:
-                                        T.CollisionSide = Side.Bottom;
+                                        info.CollisionSide = Side.Bottom;
                                         break;
                                     case 1:
-                                        T.CollisionSide = Side.Top;
+                                        info.CollisionSide = Side.Top;
                                         break;
                                 }
                             }
                         }
-                        switch (T.CollisionSide)
+                        switch (info.CollisionSide)
                         {
                             case Side.Top:
-                                Bottom = T.ObjectHit.Top;
+                                Bottom = info.ObjectHit.Top;
                                 standing = true;
-                                objectstand = T.ObjectHit;
+                                objectstand = info.ObjectHit;
                                 // Only downward speed is cancelled, so a rock moving upward keeps
                                 // rising off the surface.
                                 yspeed = Math.Min(yspeed, 0);
                                 break;
                             case Side.Bottom:
-                                Top = T.ObjectHit.Bottom;
+                                Top = info.ObjectHit.Bottom;
                                 yspeed = Math.Max(yspeed, 0);
                                 break;
                             case Side.Left:
-                                Right = T.ObjectHit.Left;
+                                Right = info.ObjectHit.Left;
                                 xspeed = Math.Min(xspeed, 0);
                                 break;
                             case Side.Right:
-                                Left = T.ObjectHit.Right;
+                                Left = info.ObjectHit.Right;
                                 xspeed = Math.Max(xspeed, 0);
                                 break;
 
