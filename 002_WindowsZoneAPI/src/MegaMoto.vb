@@ -189,7 +189,7 @@ Public Class MegaMoto
             ' riders and drag speed see no jump. With screenbounds X 0 and Width 1920, Left 1925
             ' becomes 5.
             Select Case screenboundmode
-                Case 0
+                Case ScreenWindow.NonConstantHScrolling
                     If Me.Left > screenbounds.Right Then
                         Me.Left = UnAdjustH(AdjustH(Me.Left) - screenbounds.Width)
                         Me.lastpos.X = UnAdjustH(AdjustH(Me.lastpos.X) - screenbounds.Width)
@@ -199,7 +199,7 @@ Public Class MegaMoto
                     End If
                 ' Mode 2 treats the bounds as walls and pauses there. Other modes leave horizontal
                 ' position alone.
-                Case 2
+                Case ScreenWindow.ConstantHVScrolling
                     If Me.Right >= screenbounds.Right And Me.xspeed > 0 Then
                         Me.Right = screenbounds.Right
                         Me.xspeed = 0

@@ -25,7 +25,7 @@ Public Class MetalSonic
         Me.brakes = Decimal.Parse(infoset.GetValueOrDefault("brakes", "0"), Globalization.CultureInfo.InvariantCulture)
         Me.canroll = True
         Me.canspindash = True
-        Me.animnum = 6
+        Me.animnum = Animations.Pickup
         Me.lastpos = Me.Bounds
         ' A single life. Reset deletes it once lives is no longer above 0.
         Me.lives = 1
@@ -55,7 +55,7 @@ Public Class MetalSonic
                 Me.mycontroller.ButtonsHeld.Down = True
             ElseIf Not Me.jumping And Not Me.rolling And Not Me.dying Then
                 Me.mycontroller.ButtonsHeld.Down = False
-                Me.ChangeAnimation(9)
+                Me.ChangeAnimation(Animations.Spindash)
                 ' The sound plays only on the first frame of a charge.
                 If Not Me.spindashing Then PlaySound("roll.wav")
                 Me.spindashing = True
@@ -94,7 +94,7 @@ Public Class MetalSonic
         End If
         ' When far away (over 400 px), grounded and slow, it starts a longer charge (count 8).
         If Math.Abs(Module1.objects.Item(0).X - Me.X) > 400 And Me.ground And Not Me.rolling And Not Me.dying And Math.Abs(Me.xspeed) < 12 Then
-            Me.ChangeAnimation(9)
+            Me.ChangeAnimation(Animations.Spindash)
             If Not Me.spindashing Then PlaySound("roll.wav")
             Me.spindashing = True
             Me.rolling = True
@@ -116,7 +116,7 @@ Public Class MetalSonic
             Me.spindashcount = 0
             Me.invulnerable = 0
             Me.rings = 0
-            Me.ChangeAnimation(6)
+            Me.ChangeAnimation(Animations.Pickup)
             ' lastpos is set to Bounds so the respawn is not read as movement.
             Me.lastpos = Me.Bounds
         Else

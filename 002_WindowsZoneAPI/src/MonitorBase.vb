@@ -179,7 +179,7 @@ Public MustInherit Class MonitorBase
                     Me.objectstand = Nothing
                 End If
                 Select Case screenboundmode
-                    Case 0
+                    Case ScreenWindow.NonConstantHScrolling
                         If Me.Left > screenbounds.Right Then
                             Me.Left = UnAdjustH(AdjustH(Me.Left) - screenbounds.Width)
                             Me.lastpos.X = UnAdjustH(AdjustH(Me.lastpos.X) - screenbounds.Width)
@@ -188,7 +188,7 @@ Public MustInherit Class MonitorBase
                             Me.lastpos.X = UnAdjustH(AdjustH(Me.lastpos.Right) + screenbounds.Width) - Me.lastpos.Width
                         End If
                     ' Walls stop the box without the pause movers take.
-                    Case 2
+                    Case ScreenWindow.ConstantHVScrolling
                         If Me.Right >= screenbounds.Right And Me.xspeed > 0 Then
                             Me.Right = screenbounds.Right
                             Me.xspeed = 0

@@ -91,7 +91,7 @@ Public Class Motobug
             End If
 
             For Each t In CheckCollision()
-                If Not isSet(t.CollisionType, 1) Then Continue For
+                If Not isSet(t.CollisionType, CollisionType.Solid) Then Continue For
                 ' An overlap with no clear side is pushed out along the faster axis; ties go
                 ' vertical, and zero speed there leaves Middle unresolved.
                 If t.CollisionSide = Side.Middle Then

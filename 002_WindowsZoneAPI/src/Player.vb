@@ -83,7 +83,7 @@ Public Class Player
             .canfly = Boolean.Parse(ini.GetValueOrDefault("canfly", "False"))
             .canglide = Boolean.Parse(ini.GetValueOrDefault("canglide", "False"))
             'because of tailsupdate, which requires animationset to not be nothing (dllnotfound)
-            .animnum = 6
+            .animnum = Animations.Pickup
             .lastpos = .Bounds
         End With
         'Our quick hack to allow custom controls to work
@@ -328,7 +328,7 @@ Public Class Player
                     Dim hitside As Boolean = False
                     'Detect hitting a side of the screen
                     Select Case screenboundmode
-                        Case 0 'Allow wrapping around
+                        Case ScreenWindow.NonConstantHScrolling 'Allow wrapping around
                             If Left > screenbounds.Right Then
                                 Left = UnAdjustH(AdjustH(Left) - screenbounds.Width)
                                 ' lastpos is shifted by the same screen width, so the difference
@@ -339,7 +339,7 @@ Public Class Player
                                 Right = UnAdjustH(AdjustH(Right) + screenbounds.Width)
                                 lastpos.X = UnAdjustH(AdjustH(lastpos.Right) + screenbounds.Width) - lastpos.Width
                             End If
-                        Case 2 'Stay on-screen
+                        Case ScreenWindow.ConstantHVScrolling 'Stay on-screen
                             ' The clamp only applies while moving toward the edge, so the player
                             ' can still walk away from it. Modes other than 0 and 2 do nothing
                             ' here.
@@ -596,7 +596,7 @@ Public Class Player
             yspeed = Top - lastpos.Top
         End If
         'Make legs work right
-        If ground And (animnum <= 3 Or animnum = Animations.Balance1 Or animnum = Animations.Balance2) Then
+        If ground And (animnum <= Animations.Run Or animnum = Animations.Balance1 Or animnum = Animations.Balance2) Then
             If xspeed = 0 Then
                 If objectstand IsNot Nothing Then
                     ' A player standing still with its centre past a platform edge balances.

@@ -24,7 +24,7 @@ Public Class Ring
     Public Overrides Function Hit(ByVal ObjectHit As WindowsZoneAPI.GameObject, ByVal Side As WindowsZoneAPI.Side) As WindowsZoneAPI.CollisionType
         ' Only a spinning ring pays out, so repeated hits during the Collect animation add no more
         ' rings.
-        If TypeOf ObjectHit Is Player And animnum = 0 Then
+        If TypeOf ObjectHit Is Player And animnum = Animations.Spin Then
             ChangeAnimation(Animations.Collect)
             PlaySound("ring.wav")
             DirectCast(ObjectHit, Player).AddRings(1)
@@ -165,7 +165,7 @@ Public Class ScatteredRing
     Public Overrides Function Hit(ByVal ObjectHit As WindowsZoneAPI.GameObject, ByVal Side As WindowsZoneAPI.Side) As WindowsZoneAPI.CollisionType
         ' The t <= 448 check blocks pickup for the first 64 frames, so freshly scattered rings are
         ' not caught again at once.
-        If TypeOf ObjectHit Is Player And animnum = 0 And t <= 448 Then
+        If TypeOf ObjectHit Is Player And animnum = Animations.Spin And t <= 448 Then
             ChangeAnimation(Animations.Collect)
             PlaySound("ring.wav")
             DirectCast(ObjectHit, Player).AddRings(1)

@@ -155,7 +155,7 @@ namespace GHZrock
                 }
                 switch (Module1.screenboundmode)
                 {
-                    case 0:
+                    case (int)ScreenWindow.NonConstantHScrolling:
                         if (Left > Module1.screenbounds.Right)
                         {
                             Left = Module1.UnAdjustH(Module1.AdjustH(Left) - Module1.screenbounds.Width);
@@ -171,7 +171,7 @@ namespace GHZrock
                         break;
                     case 1:
                         break;
-                    case 2:
+                    case (int)ScreenWindow.ConstantHVScrolling:
                         // The rock is stopped only while it moves outward, so it can leave an edge
                         // it already touches.
                         if (Right >= Module1.screenbounds.Right && xspeed > 0)

@@ -200,7 +200,7 @@ Imports WindowsZoneAPI
             Me.ground = onGround
             If Not ground Then objectstand = Nothing
             Select Case screenboundmode 'screen bounds collision
-                Case 0 'wrap
+                Case ScreenWindow.NonConstantHScrolling 'wrap
                     If Left > screenbounds.Right Then
                         Left = UnAdjustH(AdjustH(Left) - screenbounds.Width)
                         ' lastpos is shifted by the same width, so speeds taken from Left minus
@@ -212,7 +212,7 @@ Imports WindowsZoneAPI
                     End If
                 Case 1
                     'we actually do nothing here
-                Case 2
+                Case ScreenWindow.ConstantHVScrolling
                     ' In this mode the edge acts like a wall and triggers the same wait-then-turn
                     ' as bumping an object.
                     If Right >= screenbounds.Right And xspeed > 0 Then
@@ -275,7 +275,7 @@ Imports WindowsZoneAPI
                 ' bottom of the screen it is on.
                 If Top >= CurrentScreenBounds(Point.Round(Position)).Bottom Then delete = True
                 Select Case screenboundmode 'screen bounds collision
-                    Case 0 'wrap
+                    Case ScreenWindow.NonConstantHScrolling 'wrap
                         If Left > screenbounds.Right Then
                             Left = UnAdjustH(AdjustH(Left) - screenbounds.Width)
                             lastpos.X = UnAdjustH(AdjustH(lastpos.X) - screenbounds.Width)
