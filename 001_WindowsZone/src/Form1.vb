@@ -178,8 +178,8 @@ Public Class Form1
         Dim avgTime As Double
         Dim elapsed As TimeSpan
         Dim wnds() As SystemWindow = ManagedWinapi.Windows.SystemWindow.AllToplevelWindows
-        Dim strs1 As String
-        Dim strs2 As String
+        Dim hudlabels As String
+        Dim hudvalues As String
         Dim i As Integer
         ' The index advances only when nothing was removed, because RemoveAt shifts the next
         ' window into slot i.
@@ -261,15 +261,15 @@ Public Class Form1
         Next
         avgTime /= times.Count
         elapsed = nowtime - starttime
-        strs1 = "Time " & vbNewLine &
+        hudlabels = "Time " & vbNewLine &
             "Rings " & vbNewLine &
             "Lives "
         ' Minutes are floored and not wrapped. For example, 125.5 s shows as 2:05.500.
-        strs2 = Format(Math.Floor(elapsed.TotalMinutes), "##0") & ":" & Format(elapsed.Seconds, "00") & "." & Format(elapsed.Milliseconds, "000") & vbNewLine &
+        hudvalues = Format(Math.Floor(elapsed.TotalMinutes), "##0") & ":" & Format(elapsed.Seconds, "00") & "." & Format(elapsed.Milliseconds, "000") & vbNewLine &
             Format(DirectCast(objects(0), Player).rings, "##0") & vbNewLine &
             Format(DirectCast(objects(0), Player).lives, "#0")
         If showdebug Then
-            strs1 &= vbNewLine &
+            hudlabels &= vbNewLine &
                 "X Pos " & vbNewLine &
                 "Y Pos" & vbNewLine &
                 "X Spd " & vbNewLine &
@@ -280,7 +280,7 @@ Public Class Form1
                 "Objs " & vbNewLine &
                 "RAM " & vbNewLine &
                 "BTNS "
-            strs2 &= vbNewLine &
+            hudvalues &= vbNewLine &
                 Format(objects(0).X, "###0.###") & vbNewLine &
                 Format(objects(0).Y, "###0.###") & vbNewLine &
                 Format(objects(0).xspeed, "###0.###") & vbNewLine &
@@ -301,8 +301,8 @@ Public Class Form1
         maxmem = Math.Max(Process.GetCurrentProcess.WorkingSet64 / 1024 / 1024, maxmem)
         minmem = Math.Min(Process.GetCurrentProcess.WorkingSet64 / 1024 / 1024, minmem)
         time = nowtime
-        DrawHUDStr(0, 0, strs1)
-        DrawHUDStr(MeasureHUDStr(strs1).Width, 0, strs2)
+        DrawHUDStr(0, 0, hudlabels)
+        DrawHUDStr(MeasureHUDStr(hudlabels).Width, 0, hudvalues)
         If gameover.Enabled Then
             Using gameoverImg As New Bitmap("GAMEOVER.png")
                 gfx.DrawImage(gameoverImg, CInt(screenbounds.Width / 2) - CInt(gameoverImg.Width / 2), CInt(screenbounds.Height / 2) - CInt(gameoverImg.Height / 2), gameoverImg.Width, gameoverImg.Height)
@@ -441,10 +441,10 @@ Public Class Form1
                 ' Next(n) returns 0..n-1, so x falls in [Left, Right) of the combined desktop.
                 Dim x As Decimal = randomgen.Next(screenbounds.Width) + screenbounds.Left
                 Dim y As Decimal = randomgen.Next(screenbounds.Height) + screenbounds.Top
-                Dim maxspd As Boolean = randomgen.Next(2) = 0
+                Dim facingright As Boolean = randomgen.Next(2) = 0
                 ' Every placeable type needs a public constructor taking (Decimal, Decimal,
                 ' Boolean). Otherwise Activator.CreateInstance throws MissingMethodException.
-                CreateObject(Activator.CreateInstance(placeableobjects(Dialog2.CheckedListBox1.CheckedIndices(chooser)), {x, y, maxspd}))
+                CreateObject(Activator.CreateInstance(placeableobjects(Dialog2.CheckedListBox1.CheckedIndices(chooser)), {x, y, facingright}))
             Next
         End If
         ' Only Cancel leaves the periodic spawner untouched. Any other result applies its interval
@@ -505,8 +505,8 @@ Public Class Form1
             Dim chooser As Integer = randomgen.Next(Dialog2.CheckedListBox1.CheckedIndices.Count)
             Dim x As Decimal = randomgen.Next(screenbounds.Width) + screenbounds.Left
             Dim y As Decimal = randomgen.Next(screenbounds.Height) + screenbounds.Top
-            Dim maxspd As Boolean = randomgen.Next(2) = 0
-            CreateObject(Activator.CreateInstance(placeableobjects(Dialog2.CheckedListBox1.CheckedIndices(chooser)), {x, y, maxspd}))
+            Dim facingright As Boolean = randomgen.Next(2) = 0
+            CreateObject(Activator.CreateInstance(placeableobjects(Dialog2.CheckedListBox1.CheckedIndices(chooser)), {x, y, facingright}))
         Next
     End Sub
 End Class

@@ -21,27 +21,27 @@ Public Class MonitorBump
         X += xspeed
         Y += yspeed
 
-        For Each k In CheckCollision()
-            If Not isSet(k.CollisionType, CollisionType.Solid) Then Continue For
+        For Each info In CheckCollision()
+            If Not isSet(info.CollisionType, CollisionType.Solid) Then Continue For
             ' A Middle overlap ends collision handling for this tick.
-            If k.CollisionSide = Side.Middle Then
+            If info.CollisionSide = Side.Middle Then
                 Exit For
             End If
 
-            Select Case k.CollisionSide
+            Select Case info.CollisionSide
                 Case Side.Top
-                    Bottom = k.ObjectHit.Top
+                    Bottom = info.ObjectHit.Top
                     ground = True
                     yspeed = 0
-                    objectstand = k.ObjectHit
+                    objectstand = info.ObjectHit
                     Exit For
                 Case Side.Bottom
-                    Top = k.ObjectHit.Bottom
+                    Top = info.ObjectHit.Bottom
                     yspeed = 7 / 4
                 Case Side.Left
-                    Right = k.ObjectHit.Left
+                    Right = info.ObjectHit.Left
                 Case Side.Right
-                    Left = k.ObjectHit.Right
+                    Left = info.ObjectHit.Right
             End Select
         Next
 
@@ -50,13 +50,13 @@ Public Class MonitorBump
 checkground:
 
         ' Without a Top contact it loses ground and its platform and starts falling next tick.
-        For Each k In CheckCollision()
-            If Not isSet(k.CollisionType, CollisionType.Solid) Then Continue For
-            If k.CollisionSide = Side.Middle Then
+        For Each info In CheckCollision()
+            If Not isSet(info.CollisionType, CollisionType.Solid) Then Continue For
+            If info.CollisionSide = Side.Middle Then
                 Exit For
             End If
 
-            Select Case k.CollisionSide
+            Select Case info.CollisionSide
                 Case Side.Top
                     t = True
                 Case Side.Bottom

@@ -3,7 +3,7 @@ Imports System.Drawing
 Public Class MonitorImage
     Inherits GameObject
 
-    Private p As Integer
+    Private ticks As Integer
     Private img As Bitmap
 
     Public Event ReachedTop()
@@ -25,13 +25,13 @@ Public Class MonitorImage
     ''' stays put until deletion on tick 40.
     ''' </summary>
     Public Overrides Sub Act()
-        p += 1
+        ticks += 1
 
-        If p < 20 Then
+        If ticks < 20 Then
             Y -= 2
-        ElseIf p = 20 Then
+        ElseIf ticks = 20 Then
             RaiseEvent ReachedTop()
-        ElseIf p = 40 Then
+        ElseIf ticks = 40 Then
             delete = True
         End If
     End Sub

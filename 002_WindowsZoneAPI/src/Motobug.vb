@@ -40,7 +40,7 @@ Public Class Motobug
         If Not clicked Then
             ' Collects this tick's landing; Me.ground keeps last tick's state until it is copied
             ' over after the screen checks.
-            Dim ground As Boolean
+            Dim newground As Boolean
 
             ' Walking: speeds below 4 are raised to 4 in the DirectionMultiplier direction, faster
             ' ones are left to decay.
@@ -90,39 +90,39 @@ Public Class Motobug
                 End If
             End If
 
-            For Each t In CheckCollision()
-                If Not isSet(t.CollisionType, CollisionType.Solid) Then Continue For
+            For Each info In CheckCollision()
+                If Not isSet(info.CollisionType, CollisionType.Solid) Then Continue For
                 ' An overlap with no clear side is pushed out along the faster axis; ties go
                 ' vertical, and zero speed there leaves Middle unresolved.
-                If t.CollisionSide = Side.Middle Then
+                If info.CollisionSide = Side.Middle Then
                     If Math.Abs(xspeed) > Math.Abs(yspeed) Then
                         Select Case Math.Sign(xspeed)
-                            Case -1 : t.CollisionSide = Side.Right
-                            Case 1 : t.CollisionSide = Side.Left
+                            Case -1 : info.CollisionSide = Side.Right
+                            Case 1 : info.CollisionSide = Side.Left
                         End Select
                     Else
                         Select Case Math.Sign(yspeed)
-                            Case -1 : t.CollisionSide = Side.Bottom
-                            Case 1 : t.CollisionSide = Side.Top
+                            Case -1 : info.CollisionSide = Side.Bottom
+                            Case 1 : info.CollisionSide = Side.Top
                         End Select
                     End If
                 End If
 
-                Select Case t.CollisionSide
+                Select Case info.CollisionSide
                     Case Side.Top
-                        Bottom = t.ObjectHit.Top
-                        ground = True
-                        objectstand = t.ObjectHit
+                        Bottom = info.ObjectHit.Top
+                        newground = True
+                        objectstand = info.ObjectHit
                         yspeed = Math.Min(yspeed, 0)
                     Case Side.Bottom
-                        Top = t.ObjectHit.Bottom
+                        Top = info.ObjectHit.Bottom
                         yspeed = Math.Max(yspeed, 0)
                     Case Side.Left
-                        Right = t.ObjectHit.Left
+                        Right = info.ObjectHit.Left
                         If xspeed > 0 Then waittime = 10
                         xspeed = Math.Min(xspeed, 0)
                     Case Side.Right
-                        Left = t.ObjectHit.Right
+                        Left = info.ObjectHit.Right
                         If xspeed < 0 Then waittime = 10
                         xspeed = Math.Max(xspeed, 0)
                 End Select
@@ -135,12 +135,12 @@ Public Class Motobug
             Else
                 If Bottom >= CurrentScreenBounds(Point.Round(Position)).Bottom Then
                     Bottom = CurrentScreenBounds(Point.Round(Position)).Bottom
-                    ground = True
+                    newground = True
                     objectstand = Nothing
                 End If
             End If
 
-            Me.ground = ground
+            Me.ground = newground
 
             If Me.ground = False Then
                 objectstand = Nothing

@@ -452,19 +452,19 @@ Public Class Player
                                         ' The first wave's speed rises with the ring count, and
                                         ' each later wave of 16 goes at half speed; 20 rings give
                                         ' 16 at speed 6, then 4 at speed 3.
-                                        Dim r As Decimal = 3 * (Floor(rings / 16D) + 1)
+                                        Dim ringspeed As Decimal = 3 * (Floor(rings / 16D) + 1)
                                         Dim direction As Boolean = False
                                         For i As Integer = 0 To rings - 1
                                             Dim ring As New ScatteredRing(X, Y)
-                                            ring.yspeed = CDec(-Sin(angle * PI / 180)) * r
-                                            ring.xspeed = CDec(Cos(angle * PI / 180)) * r
+                                            ring.yspeed = CDec(-Sin(angle * PI / 180)) * ringspeed
+                                            ring.xspeed = CDec(Cos(angle * PI / 180)) * ringspeed
                                             If direction = True Then
                                                 ring.xspeed *= -1
                                                 angle += 22.5 '1/16th of a circle
                                             End If
                                             direction = Not direction
                                             If ((i + 1) Mod 16 = 0) Then 'Every 16th ring, reduce speed and angle and go off again.
-                                                r /= 2
+                                                ringspeed /= 2
                                                 angle = 101.25
                                             End If
                                             CreateObject(ring)

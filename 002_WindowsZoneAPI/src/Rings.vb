@@ -64,7 +64,7 @@ Public Class ScatteredRing
     ''' Frames left to live, counted down once per Act while the ring is neither held nor being
     ''' collected.
     ''' </summary>
-    Dim t As Integer = 512
+    Dim framesleft As Integer = 512
     Public Sub New(ByVal x As Decimal, ByVal y As Decimal)
         MyBase.New(x, y)
     End Sub
@@ -147,9 +147,9 @@ Public Class ScatteredRing
                             xspeed *= -0.25@
                         End If
                 End Select
-                t -= 1
+                framesleft -= 1
                 ' 512 frames of life in all.
-                If t = 0 Then delete = True
+                If framesleft = 0 Then delete = True
             End If
         Else
             X += Cursor.X - lastmouse.X
@@ -163,18 +163,18 @@ Public Class ScatteredRing
         Animate()
     End Sub
     Public Overrides Function Hit(ByVal ObjectHit As WindowsZoneAPI.GameObject, ByVal Side As WindowsZoneAPI.Side) As WindowsZoneAPI.CollisionType
-        ' The t <= 448 check blocks pickup for the first 64 frames, so freshly scattered rings are
-        ' not caught again at once.
-        If TypeOf ObjectHit Is Player And animnum = Animations.Spin And t <= 448 Then
+        ' The framesleft <= 448 check blocks pickup for the first 64 frames, so freshly scattered
+        ' rings are not caught again at once.
+        If TypeOf ObjectHit Is Player And animnum = Animations.Spin And framesleft <= 448 Then
             ChangeAnimation(Animations.Collect)
             PlaySound("ring.wav")
             DirectCast(ObjectHit, Player).AddRings(1)
         End If
     End Function
     Public Overrides Sub Draw(ByVal gfx As System.Drawing.Graphics)
-        ' During the last 64 frames the ring is drawn only on even t, which makes it flicker
-        ' before vanishing.
-        If t > 64 Or t Mod 2 < 1 Then MyBase.Draw(gfx)
+        ' During the last 64 frames the ring is drawn only on even framesleft, which makes it
+        ' flicker before vanishing.
+        If framesleft > 64 Or framesleft Mod 2 < 1 Then MyBase.Draw(gfx)
     End Sub
 End Class
 Public Class Shield
