@@ -29,7 +29,7 @@ Friend Module Setup
         Return started
     End Function
 
-    Public Function Player() As Player
+    Public Function RunningPlayer() As Player
         Return DirectCast(objects(0), Player)
     End Function
 
@@ -37,7 +37,7 @@ Friend Module Setup
     ''' The player standing still at x, on the screen bottom.
     ''' </summary>
     Public Function PlayerOnGround(ByVal x As Integer) As Player
-        Dim p As Player = Player()
+        Dim p As Player = RunningPlayer()
         standonscreenbottom = True
         inputmode = inputmodes.keyboard
         p.debug = False
