@@ -1,4 +1,4 @@
-<DebugEntry("Spikes (Down)", "Spikes.ini", 2, 0, False)> _
+<DebugEntry("Spikes (Down)", "spikes.ini", 2, 0, False)> _
 Public Class SpikesD
     Inherits GameObject
     ''' <summary>
@@ -58,7 +58,7 @@ Public Class SpikesH
         Return t
     End Function
 End Class
-<DebugEntry("Spikes (Up + Physics)", "Spikes.ini", 1, 0, False)> _
+<DebugEntry("Spikes (Up + Physics)", "spikes.ini", 1, 0, False)> _
 Public Class SpikesP
     Inherits SpikesU
     Public Overrides ReadOnly Property Pushable() As Boolean
@@ -190,7 +190,7 @@ Public Class SpikesP
         Animate()
     End Sub
 End Class
-<DebugEntry("Spikes (Up)", "Spikes.ini", 1, 0, False)> _
+<DebugEntry("Spikes (Up)", "spikes.ini", 1, 0, False)> _
 Public Class SpikesU
     Inherits GameObject
     Public Overrides ReadOnly Property hurtsPlayer() As Boolean
